@@ -1,0 +1,15 @@
+' The start: plays the Silverlight plug-in, which creates App and starts it, and prints what the placeholder shows.
+Imports Telerik.Windows.Controls
+
+Module Program
+    Sub Main()
+        Dim app As New HtmlPlaceHolderSL3.App()
+        app.Start()
+        Dim placeholder As RadHtmlPlaceholder = app.RootVisual.FindName("htmlPlaceholder")
+        Show("loaded", placeholder)
+    End Sub
+
+    Sub Show(state As String, placeholder As RadHtmlPlaceholder)
+        Console.WriteLine($"{state}: {placeholder.Visibility} {placeholder.SourceUrl}")
+    End Sub
+End Module
