@@ -7,6 +7,11 @@ Module Program
         app.Start()
         Dim placeholder As RadHtmlPlaceholder = app.RootVisual.FindName("htmlPlaceholder")
         Show("loaded", placeholder)
+        app.Run(Sub()
+                    DirectCast(placeholder.Parent, RadExpander).IsExpanded = False
+                    Show("collapsing", placeholder)
+                End Sub)
+        Show("collapsed", placeholder)
     End Sub
 
     Sub Show(state As String, placeholder As RadHtmlPlaceholder)

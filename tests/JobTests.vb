@@ -4,6 +4,8 @@ Imports Telerik.Windows.Controls
 Imports Xunit
 
 Public Class JobTests
+    Private Shared ReadOnly Url As New Uri("http://www.example.com/")
+
     Private Shared Function StartedPlaceholder(app As App) As RadHtmlPlaceholder
         app.Start()
         Return DirectCast(app.RootVisual, MainPage).FindName("htmlPlaceholder")
@@ -13,6 +15,20 @@ Public Class JobTests
     Public Sub StartShowsThePlaceholderWithTheXamlUrl()
         Dim placeholder = StartedPlaceholder(New App())
         Assert.Equal(Visibility.Visible, placeholder.Visibility)
-        Assert.Null(placeholder.SourceUrl)
+        Assert.Equal(Url, placeholder.SourceUrl)
+    End Sub
+
+    <Fact>
+    Public Sub CollapsingTheExpanderHidesThePlaceholderUntilTheChangeEnds()
+        Dim app As New App()
+        Dim placeholder = StartedPlaceholder(app)
+        Dim during As Visibility, duringUrl As Uri
+        app.Run(Sub()
+                    DirectCast(placeholder.Parent, RadExpander).IsExpanded = False
+                    during = placeholder.Visibility
+                    duringUrl = placeholder.SourceUrl
+                End Sub)
+        Assert.Equal({Visibility.Collapsed, Visibility.Visible}, {during, placeholder.Visibility})
+        Assert.Equal({Nothing, Url}, {duringUrl, placeholder.SourceUrl})
     End Sub
 End Class
