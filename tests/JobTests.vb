@@ -31,4 +31,12 @@ Public Class JobTests
         Assert.Equal({Visibility.Collapsed, Visibility.Visible}, {during, placeholder.Visibility})
         Assert.Equal({Nothing, Url}, {duringUrl, placeholder.SourceUrl})
     End Sub
+
+    <Fact>
+    Public Sub AnUnhandledErrorIsReportedToThePage()
+        Dim errors As New IO.StringWriter()
+        Console.SetError(errors)
+        Call New App().Run(Sub() Throw New Exception("a ""b""" & vbCrLf & "c"))
+        Assert.StartsWith("throw new Error(""Unhandled Error in Silverlight Application a 'b'" & vbLf & "c   at ", errors.ToString())
+    End Sub
 End Class
