@@ -1,4 +1,4 @@
-' The start: plays the Silverlight plug-in, which creates App and starts it, and prints what the placeholder shows.
+' The start: plays the plug-in and prints what the placeholder shows.
 Imports Telerik.Windows.Controls
 
 Module Program

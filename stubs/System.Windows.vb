@@ -1,7 +1,4 @@
 ' Stand-in for the Silverlight run-time and plug-in: the types the program uses, a XAML loader and a dispatcher; nothing is drawn.
-Imports System.ComponentModel
-Imports System.Reflection
-Imports System.Runtime.ExceptionServices
 
 Namespace System.Windows
     Public Enum Visibility
@@ -49,15 +46,10 @@ Namespace System.Windows
     End Class
 
     Public Class Application
-        Public Shared Property Current As Application
         Public Property RootVisual As FrameworkElement
         Public Event Startup(sender As Object, e As StartupEventArgs)
         Public Event [Exit] As EventHandler
         Public Event UnhandledException(sender As Object, e As ApplicationUnhandledExceptionEventArgs)
-
-        Public Sub New()
-            Current = Me
-        End Sub
 
         ' The plug-in's start: Startup, then the root visual is loaded.
         Public Sub Start()
@@ -75,9 +67,9 @@ Namespace System.Windows
                 Try
                     dispatcher.Pending.Dequeue().Invoke()
                 Catch ex As Exception
-                    Dim e As New ApplicationUnhandledExceptionEventArgs With {.ExceptionObject = If(TryCast(ex, TargetInvocationException)?.InnerException, ex)}
+                    Dim e As New ApplicationUnhandledExceptionEventArgs With {.ExceptionObject = If(TryCast(ex, Reflection.TargetInvocationException)?.InnerException, ex)}
                     RaiseEvent UnhandledException(Me, e)
-                    If Not e.Handled Then ExceptionDispatchInfo.Throw(e.ExceptionObject)
+                    If Not e.Handled Then Runtime.ExceptionServices.ExceptionDispatchInfo.Throw(e.ExceptionObject)
                 End Try
             Loop
         End Sub
@@ -99,7 +91,7 @@ Namespace System.Windows
                     eventInfo.AddEventHandler(target, [Delegate].CreateDelegate(eventInfo.EventHandlerType, component, attribute.Value))
                 Else
                     Dim propertyInfo = target.GetType().GetProperty(name)
-                    propertyInfo.SetValue(target, TypeDescriptor.GetConverter(propertyInfo.PropertyType).ConvertFromInvariantString(attribute.Value))
+                    propertyInfo.SetValue(target, ComponentModel.TypeDescriptor.GetConverter(propertyInfo.PropertyType).ConvertFromInvariantString(attribute.Value))
                 End If
             Next
             For Each child In element.Elements().Where(Function(c) Not c.Name.LocalName.Contains("."))
@@ -167,7 +159,7 @@ Namespace System.Windows.Browser
     End Class
 
     Public Class HtmlWindow
-        ' A browser would run the script; it goes to standard error, where the browser's console would show it.
+        ' Standard error stands for the browser's script console.
         Public Sub Eval(code As String)
             Console.Error.WriteLine(code)
         End Sub

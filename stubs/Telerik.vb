@@ -1,6 +1,5 @@
 ' Stand-in for the Telerik controls that the page uses: no HTML is shown and no animation is drawn.
 Imports System.Windows
-Imports System.Windows.Browser
 Imports System.Windows.Controls
 
 Namespace Telerik.Windows.Controls
@@ -13,11 +12,11 @@ Namespace Telerik.Windows.Controls
     Public Class RadHtmlPlaceholder
         Inherits FrameworkElement
         Public Property SourceUrl As Uri
-        Public Property HtmlPresenter As HtmlElement
+        Public Property HtmlPresenter As Browser.HtmlElement
 
         ' The presenter is made before the Loaded handlers run.
         Friend Overrides Sub OnLoaded()
-            HtmlPresenter = New HtmlElement()
+            HtmlPresenter = New Browser.HtmlElement()
             MyBase.OnLoaded()
         End Sub
     End Class
@@ -30,7 +29,7 @@ Namespace Telerik.Windows.Controls
         Public Event LayoutChangeStarted As EventHandler Implements INotifyLayoutChange.LayoutChangeStarted
         Public Event LayoutChangeEnded As EventHandler Implements INotifyLayoutChange.LayoutChangeEnded
 
-        ' Setting it is a user's click: the layout change starts now and ends when the dispatcher runs the animation's end.
+        ' Setting it is a user's click; the animation's end is queued on the dispatcher.
         Public Property IsExpanded As Boolean
             Get
                 Return m_isExpanded
