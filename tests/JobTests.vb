@@ -33,6 +33,20 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub TwoChangesKeepThePlaceholderHiddenUntilBothEnd()
+        Dim app As New App()
+        Dim placeholder = StartedPlaceholder(app)
+        Dim expander As RadExpander = placeholder.Parent
+        Dim between As Visibility
+        app.Run(Sub()
+                    expander.IsExpanded = False
+                    Deployment.Current.Dispatcher.BeginInvoke(New Action(Sub() between = placeholder.Visibility))
+                    expander.IsExpanded = True
+                End Sub)
+        Assert.Equal({Visibility.Collapsed, Visibility.Visible}, {between, placeholder.Visibility})
+    End Sub
+
+    <Fact>
     Public Sub AnUnhandledErrorIsReportedToThePage()
         Dim errors As New IO.StringWriter()
         Console.SetError(errors)
