@@ -27,6 +27,7 @@ Public Class JobTests
                     DirectCast(placeholder.Parent, RadExpander).IsExpanded = False
                     during = placeholder.Visibility
                     duringUrl = placeholder.SourceUrl
+                    placeholder.OnLoaded() ' again, while hidden
                 End Sub)
         Assert.Equal({Visibility.Collapsed, Visibility.Visible}, {during, placeholder.Visibility})
         Assert.Equal({Nothing, Url}, {duringUrl, placeholder.SourceUrl})
