@@ -41,7 +41,7 @@ Partial Public Class App
             Dim errorMsg As String = e.ExceptionObject.Message + e.ExceptionObject.StackTrace
             ' Double quotes become single quotes because the message is placed inside a
             ' double-quoted script string literal below.
-            errorMsg = errorMsg.Replace(""""c, "'"c).Replace(ChrW(13) & ChrW(10), ChrW(10))
+            errorMsg = errorMsg.Replace(""""c, "'"c).Replace(vbCrLf, vbLf)
 
             System.Windows.Browser.HtmlPage.Window.Eval("throw new Error(""Unhandled Error in Silverlight Application " + errorMsg + """);")
         Catch ex As Exception
