@@ -108,7 +108,7 @@ Public Partial Class MainPage
 
     Private Sub HtmlPlaceholder_Loaded(sender As Object, e As RoutedEventArgs)
         ' The URL is saved here, before hiding clears SourceUrl.
-        sourceUri = If((TryCast(sender, RadHtmlPlaceholder)).SourceUrl, sourceUri)
+        sourceUri = If(TryCast(sender, RadHtmlPlaceholder).SourceUrl, sourceUri)
         Me.AttachToINotifyLayoutChange(TryCast(sender, RadHtmlPlaceholder))
     End Sub
 
